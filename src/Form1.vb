@@ -102,8 +102,7 @@ Fehler:
             Lbl.Size = New System.Drawing.Size(160, 20)
             Lbl.TabIndex = 0
             Lbl.Cursor = Cursors.Hand
-            ' A folder name with a dot loses its tail here, so "v1.2" shows as "v1".
-            Lbl.Text = Path.GetFileNameWithoutExtension(items(x))
+            Lbl.Text = Path.GetFileName(items(x))
             Lbl.Font = Me.Label1.Font
             Controls.Add(Lbl) 'Fügt Label hinzu
             ' This moves the control from the form into Panel2, so its location is relative to the

@@ -22,7 +22,7 @@ Public Class Form1Tests
     <Fact>
     Public Sub SearchListsMatchingFoldersAtAnyDepthAndReplacesEarlierRows()
         Dim root = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
-        For Each folder In {"Alpha", "Beta/alphabet", "Gamma/Deep/AlPhA_deep"}
+        For Each folder In {"Alpha", "Beta/alphabet", "Beta/ALPHA.v2", "Gamma/Deep/AlPhA_deep"}
             Directory.CreateDirectory(Path.Combine(root, folder))
         Next
         Global.FolderBrowser.My.Settings.Folder = root
@@ -30,7 +30,7 @@ Public Class Form1Tests
         Try
             form.Show()
             WaitFor(Function() form.HK.Value <> Keys.None)
-            Assert.Equal({"Alpha", "alphabet", "AlPhA_deep"}, Search(form, "ALPHA"))
+            Assert.Equal({"Alpha", "ALPHA.v2", "alphabet", "AlPhA_deep"}, Search(form, "ALPHA"))
             Assert.Equal({"Gamma"}, Search(form, "gamma"))
             Assert.Empty(Search(form, "nothing"))
         Finally
