@@ -20,9 +20,6 @@ Public Class Form1
     Dim tt As New ToolTip()
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Me.Location = New Point(LocX, Locy)
-        ' clearen runs on a pool thread through Task.Run and touches Panel2. This turns off the
-        ' check that would otherwise raise on that access.
-        CheckForIllegalCrossThreadCalls = False
 
 
     End Sub
@@ -67,8 +64,9 @@ Fehler:
     End Sub
 
     Public Function prüfeübereinstimmung(input As String, suche As String) As Boolean
-        ' Like treats ?, #, [ and ] in the term as pattern characters. An empty term gives "**",
-        ' which matches every folder.
+        ' Like would treat ?, # and [ in the term as pattern characters, so each is put in brackets
+        ' to match itself. An empty term gives "**", which matches every folder.
+        suche = suche.Replace("[", "[[]").Replace("?", "[?]").Replace("#", "[#]")
         If input.ToLower Like "*" + suche.ToLower + "*" Or input.ToLower Like suche.ToLower + "*" Or input.ToLower Like "*" + suche.ToLower Then Return True Else Return False
     End Function
 
@@ -177,6 +175,8 @@ Fehler:
                     If TypeOf picture(0) Is PictureBox Then
                         Dim pictures As PictureBox = picture(0)
                         Panel2.Controls.Remove(pictures)
+                        pictures.Image.Dispose()
+                        pictures.Dispose()
                     End If
                 End If
             Catch ex As Exception
@@ -188,6 +188,7 @@ Fehler:
                     If TypeOf labels(0) Is Label Then
                         Dim Lbl As Label = labels(0)
                         Panel2.Controls.Remove(Lbl)
+                        Lbl.Dispose()
                     End If
                 End If
             Catch ex As Exception
@@ -242,9 +243,13 @@ Fehler:
         ' Disabling the form keeps the text box from starting a second search while this one runs.
         Enabled = False
         Text = "FolderBrowser - Suche... Bitte Warten"
-        Await Task.Run(AddressOf clearen)
+        clearen()
         dir_list.Clear()
-        Await Task.Run(Sub() GetDirs(New DirectoryInfo(My.Settings.Folder), input))
+        Try
+            Await Task.Run(Sub() GetDirs(New DirectoryInfo(My.Settings.Folder), input))
+        Catch
+            showerror(Err.Description, Err.Erl, Err.LastDllError, Err.Number, Err.Source, Err.GetException.ToString, Err.HelpFile)
+        End Try
         Invoke(Sub() Designeinträge(dir_list))
         Enabled = True
         Text = "FolderBrowser - Suche STRG + D"

@@ -26,13 +26,35 @@ Public Class Form1Tests
             Directory.CreateDirectory(Path.Combine(root, folder))
         Next
         Global.FolderBrowser.My.Settings.Folder = root
+        ' As in the running program, awaits come back to the UI thread.
+        Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
         Dim form As New Form1
         Try
             form.Show()
+            ' Rows are removed on the UI thread, which owns Panel2.
+            Dim removedOnOtherThread = False
+            AddHandler form.Panel2.ControlRemoved, Sub() removedOnOtherThread = removedOnOtherThread Or form.InvokeRequired
             WaitFor(Function() form.HK.Value <> Keys.None)
             Assert.Equal({"Alpha", "ALPHA.v2", "alphabet", "AlPhA_deep"}, Search(form, "ALPHA"))
             Assert.Equal({"Gamma"}, Search(form, "gamma"))
             Assert.Empty(Search(form, "nothing"))
+            Assert.False(removedOnOtherThread)
+
+            ' With no base folder (its dialog was cancelled) a search shows the error dialog, and OK
+            ' gives the form back.
+            Global.FolderBrowser.My.Settings.Folder = ""
+            Dim errorShown = False
+            Dim answerOk As New Timer With {.Interval = 50, .Enabled = True}
+            AddHandler answerOk.Tick, Sub()
+                                          For Each dialog In Application.OpenForms.OfType(Of Form).Where(Function(open) open.Text = "Fehler im Programm").ToArray()
+                                              errorShown = True
+                                              dialog.Controls.OfType(Of Button).First(Function(button) button.Text = "OK").PerformClick()
+                                          Next
+                                      End Sub
+            Assert.Empty(Search(form, "alpha"))
+            answerOk.Dispose()
+            Assert.True(errorShown)
+            Assert.Equal("FolderBrowser - Suche STRG + D", form.Text)
         Finally
             ' Its Ctrl+D would otherwise open the InputBox in the hotkey test.
             form.HK = Nothing
