@@ -114,7 +114,7 @@ Fehler:
             Bild.Name = "Bild" & x
             Bild.Size = New System.Drawing.Size(20, 20)
             Bild.TabIndex = 0
-            Bild.Image = My.Resources.Resources.Info_52px
+            Bild.Image = My.Resources.Info_52px
             Bild.SizeMode = PictureBoxSizeMode.StretchImage
             Bild.BackColor = Color.Transparent
             Controls.Add(Bild) 'Fügt Bild hinzu
