@@ -1,13 +1,13 @@
 Imports System.IO
 Public Class Form1
     Public WithEvents HK As New Hotkey()
-    Dim x As Integer = Screen.PrimaryScreen.Bounds.Width
-    Dim y As Integer = Screen.PrimaryScreen.Bounds.Height
+    Dim ScreenWidth As Integer = Screen.PrimaryScreen.Bounds.Width
+    Dim ScreenHeight As Integer = Screen.PrimaryScreen.Bounds.Height
     ''' <summary>
     ''' This is computed once when the form is built and is also used as the InputBox position.
     ''' </summary>
-    Dim LocX As Integer = x / 2 - Me.Width / 2
-    Dim Locy As Integer = y / 2 - Me.Height / 2
+    Dim LocX As Integer = ScreenWidth / 2 - Me.Width / 2
+    Dim Locy As Integer = ScreenHeight / 2 - Me.Height / 2
     Dim dir_list As New List(Of String)
     'Setzt Grund X und Y Position für die Label und Pictureboxen sowie Textbox
     Dim xText As Integer = 32
