@@ -153,8 +153,8 @@ Fehler:
         ' "C:\Daten\Bilder" gives the lines "C:", "Daten" and "Bilder".
         Dim stucktur() As String = Pfad.Split("\")
         Dim strin As String = "Struktur von " + Path.GetFileName(Pfad) + vbNewLine + vbNewLine
-        For Each Add In stucktur
-            strin = strin + Add + vbNewLine
+        For Each Teil In stucktur
+            strin = strin + Teil + vbNewLine
         Next
         Return strin
 ' After the message the function returns Nothing, so the tooltip gets no text.
@@ -168,15 +168,15 @@ Fehler:
         ' controls also count, so Count stays above the highest entry number and every index is
         ' reached.
         For x = 0 To Panel2.Controls.Count - 1
-            Dim picture() As Control
+            Dim pictures() As Control
             Try
-                picture = Panel2.Controls.Find("Bild" & x, True)
-                If picture.Length > 0 Then
-                    If TypeOf picture(0) Is PictureBox Then
-                        Dim pictures As PictureBox = picture(0)
-                        Panel2.Controls.Remove(pictures)
-                        pictures.Image.Dispose()
-                        pictures.Dispose()
+                pictures = Panel2.Controls.Find("Bild" & x, True)
+                If pictures.Length > 0 Then
+                    If TypeOf pictures(0) Is PictureBox Then
+                        Dim picture As PictureBox = pictures(0)
+                        Panel2.Controls.Remove(picture)
+                        picture.Image.Dispose()
+                        picture.Dispose()
                     End If
                 End If
             Catch ex As Exception
@@ -227,11 +227,11 @@ Fehler:
         On Error GoTo Fehler
         Debug.Print("Hotkey pressed")
         Activate()
-        Dim i As String = InputBox("Nach welchem Ordner suchst du?", "Suche", "", LocX, Locy)
+        Dim Eingabe As String = InputBox("Nach welchem Ordner suchst du?", "Suche", "", LocX, Locy)
         ' InputBox returns an empty string on Cancel, so nothing is searched then.
-        If i <> "" Then
-            TextBox1.Text = i
-            search(i)
+        If Eingabe <> "" Then
+            TextBox1.Text = Eingabe
+            search(Eingabe)
         End If
         Exit Sub
 Fehler:
