@@ -141,8 +141,7 @@ Fehler:
 
     Public Sub settooltip(Pfad As String, bezug As PictureBox)
         On Error GoTo Fehler
-        Dim Tip As String = Getstructur(Pfad)
-        tt.SetToolTip(bezug, Tip)
+        tt.SetToolTip(bezug, Getstructur(Pfad))
         Exit Sub
 Fehler:
         showerror(Err.Description, Err.Erl, Err.LastDllError, Err.Number, Err.Source, Err.GetException.ToString, Err.HelpFile)
